@@ -84,8 +84,7 @@ Public Class File
 
     ' set a file to be hidden
     Public Shared Sub SetHidden(ByVal filename As String)
-        ' SetAttributes replaces all existing attributes, so the file is left with Hidden alone
-        ' and loses flags such as ReadOnly or Archive.
-        IO.File.SetAttributes(filename, IO.FileAttributes.Hidden)
+        ' Hidden is added to the attributes that the file has, so flags such as ReadOnly stay.
+        IO.File.SetAttributes(filename, IO.File.GetAttributes(filename) Or IO.FileAttributes.Hidden)
     End Sub
 End Class
