@@ -12,7 +12,6 @@ Public Class FileTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If IO.File.Exists(fileName) Then IO.File.SetAttributes(fileName, IO.FileAttributes.Normal)
         IO.Directory.Delete(folder, True)
     End Sub
 
