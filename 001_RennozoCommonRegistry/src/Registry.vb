@@ -19,14 +19,15 @@ Public Class Registry
         Trace.WriteLine("calling ReadFromRegistry")
         Dim regKey As RegistryKey
 
-        ' The key is opened writable, so even a read needs write access to the machine-wide key; a
+        ' The key is opened read-only, so a read needs no write access to the machine-wide key; a
         ' missing key gives Nothing.
-        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key, True)
+        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key)
         If regKey Is Nothing Then
             If createIfMissing Then
                 regKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(key)
                 ' Stores an empty value so the next read finds the key and value present.
                 regKey.SetValue(valueName, "")
+                regKey.Close()
                 Return ""
             End If
             Return ""
@@ -35,13 +36,14 @@ Public Class Registry
         ' A missing value reads as an empty string, the same as a missing key, so callers cannot
         ' tell absent from empty here.
         value = CStr(regKey.GetValue(valueName, ""))
+        regKey.Close()
 
         Return value
     End Function
 
     Public Shared Function DoesRegistryValueExist(ByVal key As String, ByVal valueName As String) As Boolean
         Dim regKey As RegistryKey
-        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key, True)
+        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key)
         If regKey Is Nothing Then
             Return False
         End If
@@ -49,6 +51,7 @@ Public Class Registry
         ' Without a default, GetValue gives Nothing for an absent value, so a value stored as an
         ' empty string still counts as existing.
         value = CStr(regKey.GetValue(valueName))
+        regKey.Close()
         If value Is Nothing Then
             Return False
         End If
@@ -82,6 +85,7 @@ Public Class Registry
         End If
         Try
             regKey.SetValue(valueName, value)
+            regKey.Close()
         Catch ex As Exception
             Dim msg As String = PROJECTNAME + CLASSNAME + "error setting key " + key + " to value " + value + ex.Message
             Trace.WriteLine(msg)
